@@ -129,6 +129,38 @@ Public Class Form1
         AddHandler ButtonPlay.Click, AddressOf ButtonPlay_Click
     End Sub
 
+    ''' <summary>再生ボタン押下</summary>
+    Private Sub ButtonPlay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        If TextBoxFilePath.Text = String.Empty Then
+            Return
+        End If
+
+        '譜面を鳴らす場合はMIDIファイルを作成して別スレッドで再生する(失敗した場合はMP3のみ再生)
+        Dim exeDirectory As String = System.IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location)
+        If ToolStripButtonPlayNotes.Checked AndAlso NotesCount > 0 AndAlso File.Exists(exeDirectory & "\mml2mid.exe") Then
+            Dim tempDirectory As String = Path.GetTempPath() & System.IO.Path.GetRandomFileName
+            Directory.CreateDirectory(tempDirectory)
+            CreateMml(tempDirectory & "\temp.mml", False)
+            Dim midiFileName As String = Path.Combine(tempDirectory, "temp.mid")
+            Dim proc As Process = RunMml2Mid(exeDirectory, tempDirectory & "\temp.mml", midiFileName)
+            If proc.HasExited AndAlso proc.ExitCode = 0 AndAlso NotesPlayer.SetMusic(midiFileName) = 0 Then
+                manualEvent = New System.Threading.ManualResetEvent(False)
+                threadPlayInstance = AddressOf NotesPlayer.Play
+                threadPlayInstance.BeginInvoke(CurrentPosition, AddressOf CallbackForNotesPlayer, Nothing)
+            Else
+                Directory.Delete(tempDirectory, True)
+            End If
+        End If
+
+        '音量は設定値の20倍(ノートと同じ)
+        Player.SetVolume(Mp3Volume50 * 20)
+        Player.Play(CurrentPosition)
+        TimerPlaying.Start()
+        ChangeControlsState(False)
+
+    End Sub
+
     ''' <summary>停止ボタン押下</summary>
     Private Sub ButtonStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonStop.Click
 
@@ -985,27 +1017,7 @@ Public Class Form1
                 Directory.CreateDirectory(tempDirectory)
                 CreateMml(tempDirectory & "\temp.mml")
 
-                Dim psi As New ProcessStartInfo()
-                psi.FileName = exeDirectory & "\mml2mid.exe"
-                psi.RedirectStandardInput = False
-                psi.RedirectStandardOutput = True
-                psi.UseShellExecute = False
-                psi.CreateNoWindow = True
-                psi.Arguments = "-f """ & tempDirectory & "\temp.mml"" """ & FileName & """"
-
-                Dim proc As New Process()
-                proc = Process.Start(psi)
-
-                ' Standard output is read to the end before WaitForExit, so a child that fills the
-                ' pipe cannot block. ReadToEnd returns only when the child closes its output. The
-                ' 30 s limit below applies only after that.
-                Using sw = New StreamWriter(exeDirectory & "\" & Mml2MidLogFileName, False)
-                    sw.Write(proc.StandardOutput.ReadToEnd())
-                End Using
-
-                ' Returns after 30000 ms even if mml2mid is still running; HasExited below
-                ' separates the two cases.
-                proc.WaitForExit(30000)
+                Dim proc As Process = RunMml2Mid(exeDirectory, tempDirectory & "\temp.mml", FileName)
 
                 If Directory.Exists(tempDirectory) Then
                     Directory.Delete(tempDirectory, True)
@@ -1042,6 +1054,34 @@ Public Class Form1
 
         End If
     End Sub
+
+    ''' <summary>mml2midでMMLファイルをMIDIファイルに変換する</summary>
+    ''' <returns>mml2midのプロセス(終了したか否かと終了コードは呼び出し側で確認する)</returns>
+    Private Function RunMml2Mid(ByVal exeDirectory As String, ByVal MmlFileName As String, ByVal MidiFileName As String) As Process
+        Dim psi As New ProcessStartInfo()
+        psi.FileName = exeDirectory & "\mml2mid.exe"
+        psi.RedirectStandardInput = False
+        psi.RedirectStandardOutput = True
+        psi.UseShellExecute = False
+        psi.CreateNoWindow = True
+        psi.Arguments = "-f """ & MmlFileName & """ """ & MidiFileName & """"
+
+        Dim proc As New Process()
+        proc = Process.Start(psi)
+
+        ' Standard output is read to the end before WaitForExit, so a child that fills the
+        ' pipe cannot block. ReadToEnd returns only when the child closes its output. The
+        ' 30 s limit below applies only after that.
+        Using sw = New StreamWriter(exeDirectory & "\" & Mml2MidLogFileName, False)
+            sw.Write(proc.StandardOutput.ReadToEnd())
+        End Using
+
+        ' Returns after 30000 ms even if mml2mid is still running; the caller's HasExited check
+        ' separates the two cases.
+        proc.WaitForExit(30000)
+
+        Return proc
+    End Function
 
     Private Sub SaveProjectToFile(ByVal FileName As String, ByVal IsSavingAs As Boolean)
         Dim projData As New ClassProjectData
