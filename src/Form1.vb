@@ -552,6 +552,7 @@ Public Class Form1
                     ' A mouse click also moves the keyboard cursor to the clicked cell and focuses
                     ' it, so arrow keys continue from there.
                     ButtonCursor.Location = New Point(LocationX * FontSize * 2, LocationY * FontSize)
+                    ButtonCursor.Visible = True
                     If Not ButtonCursor.Focused Then
                         ButtonCursor.Focus()
                     End If
@@ -1505,6 +1506,9 @@ Public Class Form1
             Case Else
                 DoMouseEvent = False
         End Select
+
+        ' 処理したキーは入力キーとして扱い、矢印キーでフォーカスが他のコントロールに移らないようにする
+        e.IsInputKey = DoMouseEvent
 
         ' Replays a mouse move at the cursor so the header highlight and cell address follow
         ' keyboard moves.

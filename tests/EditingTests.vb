@@ -6,15 +6,21 @@ Public Class EditingTests
         CallPrivate("ButtonPlay_KeyDown", Nothing, New KeyEventArgs(Key))
     End Sub
 
-    Private Sub PressCursorKey(ByVal Key As Keys)
-        CallPrivate("ButtonCursor_PreviewKeyDown", Nothing, New PreviewKeyDownEventArgs(Key))
-    End Sub
+    ''' <returns>入力キーとして扱われたか(でなければフォーカスが他のコントロールに移る)</returns>
+    Private Function PressCursorKey(ByVal Key As Keys) As Boolean
+        Dim e As New PreviewKeyDownEventArgs(Key)
+        CallPrivate("ButtonCursor_PreviewKeyDown", Nothing, e)
+        Return e.IsInputKey
+    End Function
 
     <Fact>
     Public Sub ClickingACellTogglesItAndUpdatesTheLabels()
         ChooseMp3(MakeMp3(40))
         ClickCell(2, 3)
         ClickCell(0, 5)
+        ' キーボード編集モードではクリックしたセルにカーソルが表示される
+        Assert.True(Form.ButtonCursor.Visible)
+        Assert.Equal(New Point(5 * 16, 0), Form.ButtonCursor.Location)
         Assert.True(Notes(2)(3))
         Assert.Equal("2", Form.LabelNotesCount.Text)
         Assert.Equal("2", Form.LabelUsingKeyNumber.Text)
@@ -56,7 +62,7 @@ Public Class EditingTests
     Public Sub CursorKeysMoveTheCursorCell()
         ChooseMp3(MakeMp3(40))
         PressCursorKey(Keys.Up)
-        PressCursorKey(Keys.Right)
+        Assert.True(PressCursorKey(Keys.Right))
         PressCursorKey(Keys.Down)
         Assert.Equal(New Point(16, 8), Form.ButtonCursor.Location)
 

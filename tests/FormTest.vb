@@ -122,7 +122,7 @@ Public MustInherit Class FormTest
     Protected Shared Function MakeMp3(ByVal Seconds As Integer) As String
         Dim mp3 As String = Path.Combine(Path.GetTempPath(), "mid4pan2test" & Seconds & ".mp3")
         If Not File.Exists(mp3) Then
-            Dim command As String = String.Format("sox -n -r 8000 -c 1 -t wav - trim 0 {0} | lame --quiet - '{1}'", Seconds, mp3)
+            Dim command As String = String.Format("sox -V1 -n -r 8000 -c 1 -t wav - trim 0 {0} | lame --quiet - '{1}'", Seconds, mp3)
             Process.Start("bash", "-c """ & command & """").WaitForExit()
         End If
         Return mp3
