@@ -8,6 +8,16 @@ Public Class PlayTests
         End Get
     End Property
 
+    ''' <summary>譜面を鳴らす設定でノートを1つ置いて再生し、鳴っているMIDIファイルのフォルダを返す</summary>
+    Private Function PlayWithNotes() As String
+        Form.ToolStripButtonPlayNotes.Checked = True
+        ClickCell(0, 0)
+        Form.ButtonPlay.PerformClick()
+        Dim notesPlayer As ClassPlayer = DirectCast(GetField("NotesPlayer"), ClassPlayer)
+        Assert.True(WaitFor(Function() notesPlayer.IsPlaying))
+        Return Path.GetDirectoryName(notesPlayer.PlayingFileFullPath)
+    End Function
+
     ''' <summary>譜面をスクロールする(スクロールバーを動かしたときと同じ)</summary>
     Private Sub ScrollTo(ByVal X As Integer)
         Form.PanelNotes.AutoScrollPosition = New Point(X, 0)
@@ -49,8 +59,9 @@ Public Class PlayTests
         Assert.InRange(CurrentPosition, Player.MusicLength \ 2 - 200, Player.MusicLength \ 2 + 200)
         Assert.StartsWith("00:20.", Form.LabelTime.Text)
 
-        Form.ButtonPlay.PerformClick()
+        Dim notesDirectory As String = PlayWithNotes()
         ScrollTo(scrollable \ 4)
+        Assert.True(WaitFor(Function() Not Directory.Exists(notesDirectory)))
         Assert.True(Player.IsPlaying)
         Assert.InRange(Player.MusicPosition, Player.MusicLength \ 4 - 200, Player.MusicLength \ 4 + 500)
         Form.ButtonStop.PerformClick()
@@ -59,10 +70,11 @@ Public Class PlayTests
     <Fact>
     Public Sub TheEndOfTheSongStopsAndResetsTheButtons()
         ChooseMp3(MakeMp3(40))
-        ScrollTo(Form.PictureBoxNotes.Width - Form.PanelNotes.Width - 16)
-        Form.ButtonPlay.PerformClick()
+        ScrollTo(Form.PictureBoxNotes.Width - Form.PanelNotes.Width - 16 * 8)
+        Dim notesDirectory As String = PlayWithNotes()
 
         Assert.True(WaitFor(Function() Form.ButtonPlay.Enabled))
+        Assert.True(WaitFor(Function() Not Directory.Exists(notesDirectory)))
         Assert.False(Player.IsPlaying)
         Assert.False(Form.ButtonStop.Enabled)
         Assert.Equal(Player.MusicLength, Player.MusicPosition)
