@@ -142,6 +142,8 @@ Public Class Form1
             Dim tempDirectory As String = Path.GetTempPath() & System.IO.Path.GetRandomFileName
             Directory.CreateDirectory(tempDirectory)
             CreateMml(tempDirectory & "\temp.mml", False)
+            ' CallbackForNotesPlayer deletes the folder of this file, so the folder is joined with the
+            ' platform's own separator (Path.GetDirectoryName must give back tempDirectory).
             Dim midiFileName As String = Path.Combine(tempDirectory, "temp.mid")
             Dim proc As Process = RunMml2Mid(exeDirectory, tempDirectory & "\temp.mml", midiFileName)
             If proc.HasExited AndAlso proc.ExitCode = 0 AndAlso NotesPlayer.SetMusic(midiFileName) = 0 Then
