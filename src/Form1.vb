@@ -1171,11 +1171,16 @@ Public Class Form1
 
     Private Sub ToolStripMenuItemOpenHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemOpenHelp.Click
         Dim helpFile As String
-        helpFile = Application.StartupPath & "\manual.html"
+        helpFile = Path.Combine(Application.StartupPath, "manual.html")
 
         If File.Exists(helpFile) Then
             Dim p As Process
-            p = Process.Start(helpFile)
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                ' Mono は文書を直接開けないため、デスクトップの xdg-open に渡す
+                p = Process.Start("xdg-open", """" & helpFile & """")
+            Else
+                p = Process.Start(helpFile)
+            End If
         Else
             MsgBox("ヘルプファイルが見つかりません。", MsgBoxStyle.Exclamation)
         End If
