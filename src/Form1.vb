@@ -300,11 +300,12 @@ Public Class Form1
         Dim TempLength As Integer
         ' 16分音符の数を算出（曲の長さ(ミリ秒)×テンポ×4÷60000）
         TempLength = NumericUpDownTempo.Value * Player.MusicLength * 4 / 60000
-        ' Rejects grids whose picture box would exceed the 32752 px limit this check enforces.
+        ' Rejects grids with no column (a length of zero or a few ms) and grids whose picture box
+        ' would exceed the 32752 px limit this check enforces.
         ' Example with the 550 px panel: at most 2013 columns, about 251600 ms at tempo 120.
         ' Nothing is resized or reallocated on rejection.
-        If (TempLength - 1) * FontSize * 2 + PanelNotes.Width > 32752 Then
-            'ピクチャボックスリミットを超えた場合
+        If TempLength < 1 OrElse (TempLength - 1) * FontSize * 2 + PanelNotes.Width > 32752 Then
+            '列がない場合、またはピクチャボックスリミットを超えた場合
             MsgBox("MP3ファイルが長すぎるか、長さが正しく取得できなかった可能性があります。" & vbCrLf & _
                    "別のファイルを指定するか、テンポの値を変えてみてください。", MsgBoxStyle.Exclamation)
             Return False
@@ -788,6 +789,7 @@ Public Class Form1
         ' reading.
         Directory.CreateDirectory(extractFullPath)
         If DecompressGZip(FileName, extractFullPath & "\project.xml") = False Then
+            Directory.Delete(extractFullPath, True)
             Me.Cursor = Cursors.Default
             MsgBox("プロジェクトファイルのオープンに失敗しました。", MsgBoxStyle.Critical)
             Return
@@ -796,15 +798,22 @@ Public Class Form1
         Dim ser As New XmlSerializer(GetType(ClassProjectData))
         'ファイルを読み込む
         Dim fs As New FileStream(extractFullPath & "\project.xml", FileMode.Open)
-        'XMLファイルからインスタンスを逆シリアル化する
-        projData = DirectCast(ser.Deserialize(fs), ClassProjectData)
-        'ファイルを閉じる
-        fs.Close()
+        Try
+            'XMLファイルからインスタンスを逆シリアル化する
+            projData = DirectCast(ser.Deserialize(fs), ClassProjectData)
+        Catch ex As InvalidOperationException
+            Me.Cursor = Cursors.Default
+            MsgBox("プロジェクトファイルのオープンに失敗しました。", MsgBoxStyle.Critical)
+            Return
+        Finally
+            'ファイルを閉じる
+            fs.Close()
 
-        '一時展開ディレクトリを消す
-        If Directory.Exists(extractFullPath) Then
-            Directory.Delete(extractFullPath, True)
-        End If
+            '一時展開ディレクトリを消す
+            If Directory.Exists(extractFullPath) Then
+                Directory.Delete(extractFullPath, True)
+            End If
+        End Try
 
         If Player.IsPlaying Then
             Player.Pause()
