@@ -320,7 +320,7 @@ Public Class Form1
                 ReDim Notes(i)(TempLength - 1)
             Next i
         Else
-            Dim i, k As Integer
+            Dim i As Integer
             For i = 0 To line - 1
                 ' A tempo change keeps existing notes. Fewer columns drops the trailing ones; more
                 ' columns adds False cells.
@@ -439,12 +439,12 @@ Public Class Form1
                 ' The fill covers a group number, so it is redrawn when the restored column starts
                 ' a group of 8.
                 If (HoverColumn Mod 8 = 0) Then
-                    gr.DrawString(Math.Floor(((HoverColumn) / 8) + 1).ToString, setFont, SystemBrushes.ControlText, (HoverColumn * FontSize * 2) - 1, 3)
+                    gr.DrawString(Math.Floor((HoverColumn / 8) + 1).ToString, setFont, SystemBrushes.ControlText, (HoverColumn * FontSize * 2) - 1, 3)
                 End If
                 '新しく操作されている列の背景色を設定
                 gr.FillRectangle(HoverBrush, LocationX * FontSize * 2, 0, FontSize * 2 - 1, FontSize * 2 - 1)
                 If (LocationX Mod 8 = 0) Then
-                    gr.DrawString(Math.Floor(((LocationX) / 8) + 1).ToString, setFont, SystemBrushes.ControlText, (LocationX * FontSize * 2) - 1, 3)
+                    gr.DrawString(Math.Floor((LocationX / 8) + 1).ToString, setFont, SystemBrushes.ControlText, (LocationX * FontSize * 2) - 1, 3)
                 End If
             End Using
             HoverColumn = LocationX
@@ -650,10 +650,9 @@ Public Class Form1
                     sb.Append(" C1 l16 o3")
                 End If
                 Dim oct As String = oto(i Mod 12)
-                k = 0
                 ' With l16, every column emits exactly one character (note or r), so each part has
                 ' one sixteenth per column.
-                For k = k To Notes(i).Length - 1
+                For k = 0 To Notes(i).Length - 1
                     '鳴らす場合文字を追加
                     If Notes(i)(k) Then
                         If IsForJam Then
@@ -1078,8 +1077,7 @@ Public Class Form1
         psi.CreateNoWindow = True
         psi.Arguments = "-f """ & MmlFileName & """ """ & MidiFileName & """"
 
-        Dim proc As New Process()
-        proc = Process.Start(psi)
+        Dim proc As Process = Process.Start(psi)
 
         ' Standard output is read to the end before WaitForExit, so a child that fills the
         ' pipe cannot block. ReadToEnd returns only when the child closes its output. The
@@ -1183,12 +1181,11 @@ Public Class Form1
         helpFile = Path.Combine(Application.StartupPath, "manual.html")
 
         If File.Exists(helpFile) Then
-            Dim p As Process
             If Environment.OSVersion.Platform = PlatformID.Unix Then
                 ' Mono は文書を直接開けないため、デスクトップの xdg-open に渡す
-                p = Process.Start("xdg-open", """" & helpFile & """")
+                Process.Start("xdg-open", """" & helpFile & """")
             Else
-                p = Process.Start(helpFile)
+                Process.Start(helpFile)
             End If
         Else
             MsgBox("ヘルプファイルが見つかりません。", MsgBoxStyle.Exclamation)
@@ -1598,7 +1595,7 @@ Public Class Form1
             End If
 
             '対象のキーが押された場合
-            Dim i, k As Integer
+            Dim i As Integer
             For i = 0 To KeysForNotes.Length - 1
                 If e.KeyCode = KeysForNotes(i) Then
 

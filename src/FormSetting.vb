@@ -48,7 +48,7 @@ Public Class FormSetting
             Return TrackBarTiming.Value
         End Get
         Set(ByVal value As Integer)
-            If (value) >= TrackBarTiming.Minimum Then
+            If value >= TrackBarTiming.Minimum Then
                 If (value <= TrackBarTiming.Maximum) Then
                     TrackBarTiming.Value = value
                 End If
