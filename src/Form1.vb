@@ -52,7 +52,7 @@ Public Class Form1
     ''' Notes, the row header, oto lookup, KeysForNotes and the 128 px grid height all assume 16
     ''' rows.
     ''' </summary>
-    Private line As Integer = 16 '行数
+    Private RowCount As Integer = 16 '行数
     Private Const FontSize As Integer = 8
     Private Const ApplicationSettingFileName As String = "mid4pan2setting.xml"
     Private ProjectFileName As String
@@ -95,12 +95,12 @@ Public Class Form1
         Using gr As Drawing.Graphics = Drawing.Graphics.FromImage(hBmp)
             '罫線の設定
             Dim i As Integer
-            For i = 0 To line
+            For i = 0 To RowCount
                 ' Row lines are offset by 16 px because the 16 px column header sits above the
                 ' grid.
                 gr.DrawLine(SystemPens.ControlDark, 0, i * FontSize + FontSize * 2 - 1, FontSize * 2, i * FontSize + FontSize * 2 - 1)
                 ' Labels rows A–P by character code. Row 8 (I) is nudged 2 px right.
-                If Not (i = line) Then
+                If Not (i = RowCount) Then
                     '文字列(行アドレス)を描画するフォント(サイズ)を設定
                     Dim f As New Drawing.Font(SystemFonts.DefaultFont.FontFamily, 8.0!, FontStyle.Regular)
                     '文字列を描画
@@ -314,14 +314,14 @@ Public Class Form1
         '配列の初期化
         If Notes Is Nothing OrElse Notes.Length = 0 OrElse Notes(0) Is Nothing OrElse Notes(0).Length = 0 Then
             ' First allocation only: 16 rows of TempLength columns, all False.
-            ReDim Notes(line - 1)
+            ReDim Notes(RowCount - 1)
             Dim i As Integer
-            For i = 0 To line - 1
+            For i = 0 To RowCount - 1
                 ReDim Notes(i)(TempLength - 1)
             Next i
         Else
             Dim i As Integer
-            For i = 0 To line - 1
+            For i = 0 To RowCount - 1
                 ' A tempo change keeps existing notes. Fewer columns drops the trailing ones; more
                 ' columns adds False cells.
                 ReDim Preserve Notes(i)(TempLength - 1)
@@ -337,7 +337,7 @@ Public Class Form1
         Using gr As Drawing.Graphics = Drawing.Graphics.FromImage(nBmp)
             '罫線の設定
             Dim i, k As Integer
-            For i = 1 To line
+            For i = 1 To RowCount
                 gr.DrawLine(SystemPens.ControlDark, 0, i * FontSize - 1, TempLength * FontSize * 2, i * FontSize - 1)
                 ' Odd rows (B, D, …, P) are striped. MouseDown and SetButtonColor use the same
                 ' odd-row test to restore a cell.
@@ -357,7 +357,7 @@ Public Class Form1
                 End If
                 gr.DrawLine(pen, k * FontSize * 2 - 1, 0, k * FontSize * 2 - 1, PictureBoxNotes.Height)
             Next k
-            For i = 0 To line - 1
+            For i = 0 To RowCount - 1
                 For k = 0 To TempLength - 1
                     If Notes(i)(k) Then
                         ' Repaints notes kept by ReDim Preserve after a tempo change.
@@ -631,7 +631,7 @@ Public Class Form1
             sw.WriteLine()
 
             Dim i As Integer
-            For i = 0 To line - 1
+            For i = 0 To RowCount - 1
                 Dim k As Integer = 0
                 Dim sb As New System.Text.StringBuilder()
                 ' Each part is named by its row letter (A–P).
@@ -649,14 +649,14 @@ Public Class Form1
                 Else
                     sb.Append(" C1 l16 o3")
                 End If
-                Dim oct As String = oto(i Mod 12)
+                Dim noteName As String = oto(i Mod 12)
                 ' With l16, every column emits exactly one character (note or r), so each part has
                 ' one sixteenth per column.
                 For k = 0 To Notes(i).Length - 1
                     '鳴らす場合文字を追加
                     If Notes(i)(k) Then
                         If IsForJam Then
-                            sb.Append(oct)
+                            sb.Append(noteName)
                         Else
                             sb.Append("c")
                         End If
@@ -865,8 +865,8 @@ Public Class Form1
         Next
         LabelNotesCount.Text = NotesCount.ToString()
 
-        Dim tempB As Decimal
-        tempB = NumericUpDownTempo.Value
+        Dim previousTempo As Decimal
+        previousTempo = NumericUpDownTempo.Value
         ' Changing the tempo fires ValueChanged, which already rebuilds the grid when the form is
         ' visible. The explicit call still runs when the value is unchanged (no event) or the form
         ' is not yet shown, as for a project opened from the command line.
@@ -875,7 +875,7 @@ Public Class Form1
             LabelPlayingLength.Text = ZeroTimeLabelText
             ' Restoring the old tempo refires ValueChanged, which rebuilds the grid at that tempo
             ' from the loaded Notes.
-            NumericUpDownTempo.Value = tempB
+            NumericUpDownTempo.Value = previousTempo
             Exit Sub
         End If
 
