@@ -102,7 +102,7 @@ Public Class Form1
                 ' Labels rows A–P by character code. Row 8 (I) is nudged 2 px right.
                 If Not (i = RowCount) Then
                     '文字列(行アドレス)を描画するフォント(サイズ)を設定
-                    Dim f As New Drawing.Font(SystemFonts.DefaultFont.FontFamily, 8.0!, FontStyle.Regular)
+                    Dim f As New Drawing.Font(SystemFonts.DefaultFont.FontFamily, FontSize, FontStyle.Regular)
                     '文字列を描画
                     gr.DrawString(Chr(i + 65), _
                         f, SystemBrushes.ControlText, 1.0F + CSng(IIf(i = 8, 2, 0)), i * FontSize + FontSize * 2 - 1)
@@ -390,7 +390,7 @@ Public Class Form1
                 ' (1-based) is labelled 2.
                 If i Mod 8 = 1 Then
                     '文字列(小節番号)を描画するフォント(サイズ)を設定
-                    Dim f As New Drawing.Font(SystemFonts.DefaultFont.FontFamily, 8.0!, FontStyle.Regular)
+                    Dim f As New Drawing.Font(SystemFonts.DefaultFont.FontFamily, FontSize, FontStyle.Regular)
                     '文字列を描画
                     gr.DrawString(Math.Floor(((i - 1) / 8) + 1).ToString, f, SystemBrushes.ControlText, ((i - 1) * FontSize * 2) - 1, 3)
                 End If
@@ -412,7 +412,7 @@ Public Class Form1
         LocationX = e.X \ (FontSize * 2)
         LocationY = e.Y \ FontSize
 
-        Dim setFont As New Drawing.Font(SystemFonts.DefaultFont.FontFamily, 8.0!, FontStyle.Regular)
+        Dim setFont As New Drawing.Font(SystemFonts.DefaultFont.FontFamily, FontSize, FontStyle.Regular)
 
         ' The previous hover row is repainted plain before the new one is highlighted, so HoverRow
         ' must always hold the last highlighted row.
@@ -471,7 +471,7 @@ Public Class Form1
         Else
 
             'アクティベートされているセルを以前の色に戻す内容
-            Dim setFont As New Drawing.Font(SystemFonts.DefaultFont.FontFamily, 8.0!, FontStyle.Regular)
+            Dim setFont As New Drawing.Font(SystemFonts.DefaultFont.FontFamily, FontSize, FontStyle.Regular)
             Using gr As Drawing.Graphics = Drawing.Graphics.FromImage(PictureBoxRowHeader.Image)
                 '操作されていた行の背景色を戻す
                 gr.FillRectangle(SystemBrushes.Control, 0, HoverRow * FontSize + FontSize * 2, FontSize * 2 - 1, FontSize - 1)
